@@ -1,0 +1,99 @@
+' Stand-in for Excel's interop library: Excel is a host program that this machine lacks. It holds
+' only what the import form calls, and reads the real .xls or .xlsx file with ExcelDataReader. Open
+' reads the whole workbook, so no file stays open.
+Imports System.IO
+Imports ExcelDataReader
+
+Public Class ApplicationClass
+    Public ReadOnly Property Workbooks As New Workbooks
+End Class
+
+Public Class Workbooks
+    Public Function Open(ByVal path As String) As Workbook
+        Dim book As New Workbook
+        Using stream = File.Open(path, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), reader = ExcelReaderFactory.CreateReader(stream)
+            Do
+                Dim rows As New List(Of Object())
+                While reader.Read()
+                    rows.Add(Enumerable.Range(0, reader.FieldCount).Select(Function(column) reader.GetValue(column)).ToArray())
+                End While
+                book.Sheets.Add(New Worksheet(reader.Name, rows))
+            Loop While reader.NextResult()
+        End Using
+        Return book
+    End Function
+End Class
+
+Public Class Workbook
+    Public ReadOnly Property Sheets As New List(Of Worksheet)
+
+    Public ReadOnly Property Worksheets(ByVal name As String) As Worksheet
+        Get
+            Return Sheets.Single(Function(sheet) sheet.Name = name)
+        End Get
+    End Property
+End Class
+
+Public Class Worksheet
+    Public ReadOnly Property Name As String
+    ' From cell A1 to the last row and column that the file holds.
+    Public ReadOnly Property UsedRange As Range
+
+    Public Sub New(ByVal name As String, ByVal rows As List(Of Object()))
+        Me.Name = name
+        UsedRange = New Range(rows, 1, 1, rows.Count, If(rows.Count = 0, 0, rows.Max(Function(row) row.Length)))
+    End Sub
+
+    Public ReadOnly Property Cells(ByVal row As Integer, ByVal column As Integer) As Range
+        Get
+            Return UsedRange.Cells(row, column)
+        End Get
+    End Property
+End Class
+
+Public Class Range
+    Private ReadOnly sheetRows As List(Of Object())
+    Private ReadOnly top, left, height, width As Integer
+
+    Public Sub New(ByVal sheetRows As List(Of Object()), ByVal top As Integer, ByVal left As Integer, ByVal height As Integer, ByVal width As Integer)
+        Me.sheetRows = sheetRows
+        Me.top = top
+        Me.left = left
+        Me.height = height
+        Me.width = width
+    End Sub
+
+    Public ReadOnly Property Count As Integer
+        Get
+            Return height * width
+        End Get
+    End Property
+
+    ' One cell a row, so that Count counts the rows.
+    Public ReadOnly Property Rows As Range
+        Get
+            Return New Range(sheetRows, top, left, height, 1)
+        End Get
+    End Property
+
+    ' One cell a column, so that Count counts the columns.
+    Public ReadOnly Property Columns As Range
+        Get
+            Return New Range(sheetRows, top, left, 1, width)
+        End Get
+    End Property
+
+    Public ReadOnly Property Cells(ByVal row As Integer, ByVal column As Integer) As Range
+        Get
+            Return New Range(sheetRows, top + row - 1, left + column - 1, 1, 1)
+        End Get
+    End Property
+
+    ' The top left cell's value as Excel gives it: String, Double, Date or Boolean, Nothing when empty.
+    Public ReadOnly Property Value As Object
+        Get
+            If top > sheetRows.Count OrElse left > sheetRows(top - 1).Length Then Return Nothing
+            Return sheetRows(top - 1)(left - 1)
+        End Get
+    End Property
+End Class
