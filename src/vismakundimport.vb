@@ -83,6 +83,9 @@ Public Class vismakundimport
         Dim xlBook As Excel.Workbook = xlApp.Workbooks.Open(ExcelFile.Text)
         Dim xlSheet = xlBook.Worksheets(ExcelSheet.Text)
         Dim xlRange = xlSheet.UsedRange
+        ' Under Mono, changing a combo column's items refills the grid's open cell editor and fails
+        ' when nothing is chosen in it, so the edit is ended first.
+        FieldConnections.EndEdit()
         ExcelColumn.Items.Clear()
         For xlColumn = 1 To xlRange.Columns.Count
             Dim xlCell As Excel.Range = xlRange.Cells(1, xlColumn)
@@ -382,6 +385,9 @@ Public Class vismakundimport
                 localFields = priceFields
         End Select
 
+        ' Under Mono, changing a combo column's items refills the grid's open cell editor and fails
+        ' when nothing is chosen in it, so the edit is ended first.
+        FieldConnections.EndEdit()
         VismaField.Items.Clear()
         For i = 0 To UBound(localFields)
             ' Items read as "field number. name". The import uses the number before the first dot
