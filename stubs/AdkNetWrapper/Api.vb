@@ -67,7 +67,8 @@ Public Class Api
     End Function
 
     Public Shared Function AdkGetErrorText(ByVal adkError As ADKERROR, ByVal type As ADK_ERROR_TEXT_TYPE, ByRef text As String, ByVal length As Integer) As ADKERROR
-        text = If(adkError.Text, "").Substring(0, Math.Min(length, If(adkError.Text, "").Length))
+        text = If(adkError.Text, "")
+        If text.Length > length Then text = text.Substring(0, length)
         Return Nothing
     End Function
 
