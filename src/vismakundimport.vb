@@ -61,6 +61,8 @@ Public Class vismakundimport
                 For Each xlSheet As Excel.Worksheet In xlBook.Sheets
                     ExcelSheet.Items.Add(xlSheet.Name)
                 Next xlSheet
+                xlBook.Close()
+                xlApp.Quit()
                 releaseObject(xlApp)
                 releaseObject(xlBook)
             End If
@@ -93,6 +95,8 @@ Public Class vismakundimport
             ' first dot, so dots in a header do no harm.
             ExcelColumn.Items.Add(xlColumn & ". " & xlCell.Value())
         Next xlColumn
+        xlBook.Close()
+        xlApp.Quit()
         releaseObject(xlApp)
         releaseObject(xlBook)
         releaseObject(xlSheet)
@@ -272,6 +276,9 @@ Public Class vismakundimport
                 Dim response As Integer
                 response = MsgBox("Följande kan påverka importen, vill du fortsätta ändå?" & vbCrLf & vbCrLf & statusmsg, MsgBoxStyle.Information + MsgBoxStyle.YesNo, "Importera " & objekttyp.Text)
                 If response = MsgBoxResult.No Then ' User chose No.
+                    xlBook.Close()
+                    xlApp.Quit()
+                    Api.AdkClose()
                     Exit Sub ' Bail out.
                 End If
             End If
@@ -354,6 +361,8 @@ Public Class vismakundimport
             addStatus("Import avslutad.")
         End If
 
+        xlBook.Close()
+        xlApp.Quit()
         releaseObject(xlApp)
         releaseObject(xlBook)
         releaseObject(xlSheet)

@@ -3,15 +3,17 @@ Imports System.Reflection
 Imports Xunit
 
 ' Drives the import form as the program joins it, with the Excel and ADK stand-ins from stubs/, on
-' data/kunder.xlsx and a company folder made for each test.
+' a copy of data/kunder.xlsx in a company folder made for each test.
 Public Class ImportFormTests
     Implements IDisposable
 
     Private ReadOnly form As New Global.vismakundimport.vismakundimport
     Private ReadOnly company As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+    Private ReadOnly excelFile As String = Path.Combine(company, "kunder.xlsx")
     Private ReadOnly messages As New List(Of String)
 
     Public Sub New()
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "kunder.xlsx"), excelFile)
         form.Show()
     End Sub
 
@@ -34,11 +36,15 @@ Public Class ImportFormTests
         Return CType(Grid.Columns(column), DataGridViewComboBoxColumn).Items.Cast(Of String)().ToArray()
     End Function
 
-    ' Clicks a button and answers each message box it opens, keeping the box's text.
+    ' Clicks a button, accepts the file dialog it opens as it stands, and answers each message box it
+    ' opens, keeping the box's text.
     Private Sub Click(ByVal button As String, Optional ByVal answer As DialogResult = DialogResult.No)
         Using timer As New Timer With {.Interval = 50}
             AddHandler timer.Tick,
                 Sub()
+                    For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(open) open.GetType().Name = "DialogForm").ToList()
+                        dialog.AcceptButton.PerformClick()
+                    Next
                     For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(open) open.GetType().Name = "MessageBoxForm").ToList()
                         messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
                         box.DialogResult = answer
@@ -53,7 +59,7 @@ Public Class ImportFormTests
     Private Sub Choose(ByVal sheet As String, Optional ByVal companyPath As String = Nothing)
         Find(Of TextBox)("CompanyPath").Text = If(companyPath, company)
         Find(Of TextBox)("CommonPath").Text = company
-        Find(Of TextBox)("ExcelFile").Text = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "kunder.xlsx")
+        Find(Of TextBox)("ExcelFile").Text = excelFile
         Dim sheets = Find(Of ComboBox)("ExcelSheet")
         sheets.Items.AddRange({"Kunder", "Fel"})
         sheets.SelectedItem = sheet
@@ -74,6 +80,11 @@ Public Class ImportFormTests
         Return If(IO.File.Exists(file), IO.File.ReadAllLines(file), {})
     End Function
 
+    ' Fails while a workbook still holds the Excel file open.
+    Private Sub AssertExcelFileIsFree()
+        File.Open(excelFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
+    End Sub
+
     <Fact>
     Public Sub StartListsCustomerFields()
         Assert.Equal("Visma Dataimport 0.94", form.Text)
@@ -82,9 +93,18 @@ Public Class ImportFormTests
     End Sub
 
     <Fact>
+    Public Sub ExcelFileListsItsSheets()
+        Find(Of TextBox)("ExcelFile").Text = excelFile
+        Click("ButtonExcel")
+        Assert.Equal({"Kunder", "Fel"}, Find(Of ComboBox)("ExcelSheet").Items.Cast(Of String)())
+        AssertExcelFileIsFree()
+    End Sub
+
+    <Fact>
     Public Sub SheetListsItsHeaderRow()
         Choose("Kunder")
         Assert.Equal({"1. Kundnummer", "2. Namn", "3. Kreditgräns", "4. Spärrad", "5. Kund sedan"}, Items(1))
+        AssertExcelFileIsFree()
     End Sub
 
     <Fact>
@@ -153,6 +173,8 @@ Public Class ImportFormTests
         Dim progress = Find(Of ProgressBar)("StatusBar")
         Assert.Equal(3, progress.Maximum)
         Assert.Equal(3, progress.Value)
+        AssertExcelFileIsFree()
+
     End Sub
 
     <Fact>

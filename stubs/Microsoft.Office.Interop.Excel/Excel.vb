@@ -1,17 +1,25 @@
 ' Stand-in for Excel's interop library: Excel is a host program that this machine lacks. It holds
-' only what the import form calls, and reads the real .xls or .xlsx file with ExcelDataReader. Open
-' reads the whole workbook, so no file stays open.
+' only what the import form calls, and reads the real .xls or .xlsx file with ExcelDataReader. As in
+' Excel, an open workbook keeps its file open, so that no one can write to it, until it is closed.
 Imports System.IO
 Imports ExcelDataReader
 
 Public Class ApplicationClass
     Public ReadOnly Property Workbooks As New Workbooks
+
+    ' Closes the workbooks left open, as Excel does when it quits.
+    Public Sub Quit()
+        Workbooks.Opened.ForEach(Sub(book) book.Close())
+    End Sub
 End Class
 
 Public Class Workbooks
+    Friend ReadOnly Opened As New List(Of Workbook)
+
     Public Function Open(ByVal path As String) As Workbook
-        Dim book As New Workbook
-        Using stream = File.Open(path, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), reader = ExcelReaderFactory.CreateReader(stream)
+        Dim book As New Workbook(File.Open(path, FileMode.Open, FileAccess.Read, FileShare.Read))
+        Opened.Add(book)
+        Using reader = ExcelReaderFactory.CreateReader(book.Stream, New ExcelReaderConfiguration With {.LeaveOpen = True})
             Do
                 Dim rows As New List(Of Object())
                 While reader.Read()
@@ -25,7 +33,16 @@ Public Class Workbooks
 End Class
 
 Public Class Workbook
+    Friend ReadOnly Stream As FileStream
     Public ReadOnly Property Sheets As New List(Of Worksheet)
+
+    Friend Sub New(ByVal stream As FileStream)
+        Me.Stream = stream
+    End Sub
+
+    Public Sub Close()
+        Stream.Dispose()
+    End Sub
 
     Public ReadOnly Property Worksheets(ByVal name As String) As Worksheet
         Get
