@@ -91,8 +91,8 @@ Public Class vismakundimport
         ExcelColumn.Items.Clear()
         For xlColumn = 1 To xlRange.Columns.Count
             Dim xlCell As Excel.Range = xlRange.Cells(1, xlColumn)
-            ' Items read as "column number. header". Later code keeps only the text before the
-            ' first dot, so dots in a header do no harm.
+            ' Items read as "column number. header", counted from the used range's first column.
+            ' Later code keeps only the text before the first dot, so dots in a header do no harm.
             ExcelColumn.Items.Add(xlColumn & ". " & xlCell.Value())
         Next xlColumn
         xlBook.Close()
@@ -253,13 +253,13 @@ Public Class vismakundimport
                     handleAdkError(adkErr, Api.ADK_ERROR_TEXT_TYPE.elRc)
                 End If
                 excelcol = Split(row.Cells(1).Value, ".")(0)
-                ' Row 1 holds the headers. Only the first over-long value per mapping is reported.
-                ' It is a warning rather than a retry error, because the import truncates the
-                ' value.
+                ' Row 1 of the used range holds the headers. Only the first over-long value per
+                ' mapping is reported. It is a warning rather than a retry error, because the import
+                ' truncates the value.
                 For xlRow = 2 To xlRange.Rows.Count
-                    Dim xlCell = xlSheet.Cells(xlRow, excelcol)
+                    Dim xlCell = xlRange.Cells(xlRow, excelcol)
                     If Len(Trim(xlCell.value)) > length Then
-                        statusmsg &= "- Minst ett värde på '" & row.Cells(1).Value & "' (rad " & xlRow & ") överskrider max antal tecken (" & length & ") för '" & row.Cells(0).Value & "', värdet kommer trunkeras." & vbCrLf
+                        statusmsg &= "- Minst ett värde på '" & row.Cells(1).Value & "' (rad " & xlCell.Row & ") överskrider max antal tecken (" & length & ") för '" & row.Cells(0).Value & "', värdet kommer trunkeras." & vbCrLf
                         Exit For
                     End If
                 Next xlRow
@@ -315,9 +315,11 @@ Public Class vismakundimport
                     If row.Cells(0).Value <> "" Then
                         fieldnum = Split(row.Cells(0).Value, ".")(0)
                         excelcol = Split(row.Cells(1).Value, ".")(0)
-                        Dim xlCell = xlSheet.Cells(xlRow, excelcol)
+                        Dim xlCell = xlRange.Cells(xlRow, excelcol)
                         Dim fieldtype As Api.ADK_FIELD_TYPE
                         fieldval = Trim(xlCell.value)
+                        ' An empty cell leaves the field as AdkCreateData made it.
+                        If fieldval = "" Then Continue For
                         adkErr = Api.AdkGetType(kunddata, fieldnum, fieldtype)
                         If adkErr.lRc Then
                             handleAdkError(adkErr, Api.ADK_ERROR_TEXT_TYPE.elRc)
@@ -350,8 +352,8 @@ Public Class vismakundimport
                         End If
                     End If
                 Next row
-                ' Each sheet row from 2 to the end of UsedRange becomes one AdkAdd call, blank
-                ' rows included. An error thrown later does not undo rows already added.
+                ' Each row of UsedRange after the first becomes one AdkAdd call, blank rows
+                ' included. An error thrown later does not undo rows already added.
                 adkErr = Api.AdkAdd(kunddata)
                 If adkErr.lRc Then
                     handleAdkError(adkErr, Api.ADK_ERROR_TEXT_TYPE.elRc)

@@ -61,7 +61,7 @@ Public Class ImportFormTests
         Find(Of TextBox)("CommonPath").Text = company
         Find(Of TextBox)("ExcelFile").Text = excelFile
         Dim sheets = Find(Of ComboBox)("ExcelSheet")
-        sheets.Items.AddRange({"Kunder", "Fel"})
+        sheets.Items.AddRange({"Kunder", "Fel", "Förskjuten"})
         sheets.SelectedItem = sheet
     End Sub
 
@@ -96,7 +96,7 @@ Public Class ImportFormTests
     Public Sub ExcelFileListsItsSheets()
         Find(Of TextBox)("ExcelFile").Text = excelFile
         Click("ButtonExcel")
-        Assert.Equal({"Kunder", "Fel"}, Find(Of ComboBox)("ExcelSheet").Items.Cast(Of String)())
+        Assert.Equal({"Kunder", "Fel", "Förskjuten"}, Find(Of ComboBox)("ExcelSheet").Items.Cast(Of String)())
         AssertExcelFileIsFree()
     End Sub
 
@@ -175,6 +175,12 @@ Public Class ImportFormTests
         Assert.Equal(3, progress.Value)
         AssertExcelFileIsFree()
 
+        ' Data that starts at B3, with a row whose number and yes/no cells are empty.
+        Find(Of ComboBox)("ExcelSheet").SelectedItem = "Förskjuten"
+        Map({1, 1}, {2, 2}, {6, 3}, {7, 4})
+        Grid.Rows.RemoveAt(4)
+        Click("ButtonImport")
+        Assert.Equal({"1=K004" & vbTab & "2=Dan", "1=K005" & vbTab & "2=Eva" & vbTab & "6=100" & vbTab & "7=True"}, Imported().Skip(2))
     End Sub
 
     <Fact>

@@ -53,19 +53,16 @@ End Class
 
 Public Class Worksheet
     Public ReadOnly Property Name As String
-    ' From cell A1 to the last row and column that the file holds.
+    ' From the first row and column that hold a value to the last row and column that the file holds.
     Public ReadOnly Property UsedRange As Range
 
     Public Sub New(ByVal name As String, ByVal rows As List(Of Object()))
         Me.Name = name
-        UsedRange = New Range(rows, 1, 1, rows.Count, If(rows.Count = 0, 0, rows.Max(Function(row) row.Length)))
+        Dim firstColumns = rows.Select(Function(row) Array.FindIndex(row, Function(value) value IsNot Nothing)).ToList()
+        Dim top = Math.Max(firstColumns.FindIndex(Function(column) column >= 0), 0) + 1
+        Dim left = firstColumns.Where(Function(column) column >= 0).DefaultIfEmpty(0).Min() + 1
+        UsedRange = New Range(rows, top, left, rows.Count - top + 1, If(rows.Count = 0, 0, rows.Max(Function(row) row.Length)) - left + 1)
     End Sub
-
-    Public ReadOnly Property Cells(ByVal row As Integer, ByVal column As Integer) As Range
-        Get
-            Return UsedRange.Cells(row, column)
-        End Get
-    End Property
 End Class
 
 Public Class Range
@@ -103,6 +100,13 @@ Public Class Range
     Public ReadOnly Property Cells(ByVal row As Integer, ByVal column As Integer) As Range
         Get
             Return New Range(sheetRows, top + row - 1, left + column - 1, 1, 1)
+        End Get
+    End Property
+
+    ' The sheet's number for the range's first row.
+    Public ReadOnly Property Row As Integer
+        Get
+            Return top
         End Get
     End Property
 
