@@ -80,7 +80,6 @@ Public Class vismakundimport
     End Sub
 
     Private Sub ExcelSheet_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExcelSheet.SelectedIndexChanged
-        Dim ExcelColumn As DataGridViewComboBoxColumn = FieldConnections.Columns(1)
         Dim xlApp As New Excel.ApplicationClass
         Dim xlBook As Excel.Workbook = xlApp.Workbooks.Open(ExcelFile.Text)
         Dim xlSheet = xlBook.Worksheets(ExcelSheet.Text)
@@ -382,7 +381,6 @@ Public Class vismakundimport
     End Sub
 
     Private Sub objekttyp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles objekttyp.SelectedIndexChanged
-        Dim VismaField As DataGridViewComboBoxColumn = FieldConnections.Columns(0)
         Dim localFields = Nothing
 
         Select Case objekttyp.SelectedIndex
