@@ -103,7 +103,7 @@ Public Class vismakundimport
 
     Private Sub vismakundimport_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' The 23 pixels leave room for the 20-pixel delete column. The two combo columns share the
-        ' rest, so a grid 716 wide gives (716 - 23) / 2 = 346.5, stored as 346.
+        ' rest.
         FieldConnections.Columns(0).Width = (FieldConnections.Width - 23) / 2
         FieldConnections.Columns(1).Width = FieldConnections.Columns(0).Width
     End Sub
@@ -329,8 +329,7 @@ Public Class vismakundimport
                                 If adkErr.lRc Then
                                     handleAdkError(adkErr, Api.ADK_ERROR_TEXT_TYPE.elRc)
                                 End If
-                                ' The string is cut to the field's maximum length. With a length
-                                ' of 10, "ABCDEFGHIJKL" becomes "ABCDEFGHIJ".
+                                ' The string is cut to the field's maximum length.
                                 adkErr = Api.AdkSetStr(kunddata, fieldnum, Mid$(fieldval, 1, length))
                             Case 4
                                 adkErr = Api.AdkSetDouble(kunddata, fieldnum, fieldval)
